@@ -196,6 +196,7 @@ Public Class RptMT2414_Out
             Me.Fields("H_TENPO_CD").Value = ""  '店舗コード（ヘッダー用）
             Me.Fields("H_TENPO_NM").Value = "店舗合計"     '店舗名（ヘッダー用）
             Me.Fields("TENPO_CD").Value = ""       '店舗コード
+            Me.Fields("TENPO_NM").Value = "店舗合計"     '店舗名
         Else
             Me.Fields("H_TENPO_CD").Value = Format(mRow_Main("TENPO"), "####0")  '店舗コード（ヘッダー用）
             Me.Fields("H_TENPO_NM").Value = gFnc店舗名称取得(mRow_Main("TENPO"))  '店舗名（ヘッダー用）
@@ -611,7 +612,7 @@ Public Class RptMT2414_Out
                     End If
 
                     '------ 自由選択の場合
-                    If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 10 Then
+                    If .gudt項目Data(i).mintFlag = 10 Or .gudt項目Data(i).mintFlag = 11 Then
                         intJ = intJ + 1
                         drow = dtbTitle.NewRow()
                         drow("POSY") = .gudt項目Data(i).mintPosY
