@@ -66,7 +66,8 @@ Public Class ActiveReport
         RaiseEvent DataInitialize(Me, EventArgs.Empty)
         Dim headers = Sections.OfType(Of GroupHeader)().ToList()
         Dim footers = Sections.OfType(Of GroupFooter)().Reverse().ToList()
-        Dim boxes = Sections.SelectMany(Function(s) s.Controls).OfType(Of TextBox)().Where(Function(b) b.SummaryType = SummaryType.SubTotal OrElse b.SummaryType = SummaryType.GrandTotal).ToList()
+        Dim detail = Sections.OfType(Of Detail)().First()
+        Dim boxes = Sections.SelectMany(Function(s) s.Controls).OfType(Of TextBox)().Where(Function(b) b.IsSum).ToList()
         Dim prev As Dictionary(Of String, Object) = Nothing
         subPrint(Sections.OfType(Of ReportHeader)().First(), Nothing)
         Do
@@ -90,7 +91,7 @@ Public Class ActiveReport
                 Dim dec As Decimal
                 If cur.TryGetValue(box.DataField, value) AndAlso Decimal.TryParse(Convert.ToString(value), NumberStyles.Any, CultureInfo.CurrentCulture, dec) Then box.Sum += dec
             Next
-            subPrint(Sections.OfType(Of Detail)().First(), cur)
+            subPrint(detail, cur)
             prev = cur
         Loop
         If prev IsNot Nothing Then subPrintFooters(headers, footers, 0, prev)
@@ -147,7 +148,7 @@ Public Class ActiveReport
         For Each control In section.Controls
             Dim box = TryCast(control, TextBox)
             Dim value As Object = Nothing
-            If box IsNot Nothing AndAlso (box.SummaryType = SummaryType.SubTotal OrElse box.SummaryType = SummaryType.GrandTotal) Then
+            If box IsNot Nothing AndAlso box.IsSum Then
                 box.Text = Format(box.Sum, box.OutputFormat)
             ElseIf values IsNot Nothing AndAlso values.TryGetValue(control.DataField, value) Then
                 control.Text = If(box IsNot Nothing AndAlso box.OutputFormat <> "", Format(value, box.OutputFormat), Convert.ToString(value))

@@ -34,6 +34,12 @@ Public Class TextBox
     Public Property SummaryGroup As String = ""
     Public Property SummaryRunning As SummaryRunning
     Friend Property Sum As Decimal
+
+    Friend ReadOnly Property IsSum As Boolean
+        Get
+            Return SummaryType = SummaryType.SubTotal OrElse SummaryType = SummaryType.GrandTotal
+        End Get
+    End Property
 End Class
 
 Public Enum SummaryType
