@@ -35,7 +35,9 @@ Public Class JobTests
 
     <Fact>
     Public Sub J4_Heading()
-        Dim doc = Fnc印刷()
+        sub読込()
+        gobjCommDB.mdsData.Tables("PRINTSEQ").Rows(0)("SEQ") = 41
+        Dim doc = Fncレポート作成()
         Dim lines = Fnc行(doc.Pages(0).Sections(0))
         Assert.Equal("在庫受払表（月次） 1 / 3 頁", lines(0))
         Assert.StartsWith("PGM-ID MT2414 VER " & gstrVER & " SEQ 42 印字日時 : " & Format(Now, "yyyy年MM月dd日"), lines(1))
