@@ -1,10 +1,10 @@
 Imports System.IO
 Imports Xunit
 
-''' <summary>One test a job (J1–J7), on the example data through the program's own start.</summary>
+''' <summary>One test a job, on the example data through the program's own start.</summary>
 Public Class JobTests
     <Fact>
-    Public Sub J1_DetailLine()
+    Public Sub DetailLine()
         Dim doc = Fnc印刷()
         Assert.Equal({"1001 シャツ 1,200.00 2,900.00 2026/01/05 2026/11/02 2026/11/28 24,700 57.85%",
                       "10 20 0 -2 18 15 0 13",
@@ -13,7 +13,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J2_CategorySubtotal()
+    Public Sub CategorySubtotal()
         Dim doc = Fnc印刷()
         Assert.Equal({"[分類計] 10 衣料 43,100 58.96%",
                       "15 30 2 -2 30 23 -1 21",
@@ -22,7 +22,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J3_StoreTotals()
+    Public Sub StoreTotals()
         Dim doc = Fnc印刷()
         Dim footers = Fncセクション(doc, "GrpFTENPO")
         Assert.Equal({"[店舗計] 1 本店 49,100 59.37%",
@@ -34,7 +34,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J4_Heading()
+    Public Sub Heading()
         sub読込()
         gobjCommDB.mdsData.Tables("PRINTSEQ").Rows(0)("SEQ") = 41
         Dim doc = Fncレポート作成()
@@ -48,14 +48,14 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J5_SearchConditions()
+    Public Sub SearchConditions()
         Dim doc = Fnc印刷()
         Assert.Equal({"店舗 1 〜 2", "分類 10 〜 20", "部門 自由選択", "年月 2026/11", "並び順  コード順 メーカー/規格  メーカー 委託扱い  含む"},
                      Fnc行(doc.Pages(0).Sections(0)).Skip(3).Take(5))
     End Sub
 
     <Fact>
-    Public Sub J6_Bookmarks()
+    Public Sub Bookmarks()
         Dim doc = Fnc印刷()
         Assert.Equal(10, doc.Bookmarks.Count)
         Assert.Equal("(店舗：1)本店\(分類10)衣料\(商品：1001)シャツ", doc.Bookmarks(0).Label)
@@ -65,7 +65,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J7_Progress()
+    Public Sub Progress()
         Fnc印刷()
         Assert.Equal({10, 10}, gcntFP.mcntFPintPbar)
         Assert.Equal(10, gcntFP.pbrFP.Maximum)
