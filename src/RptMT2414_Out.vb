@@ -133,9 +133,7 @@ Public Class RptMT2414_Out
     End Sub
 
 #Region "データの取得"
-    Private Sub RptMT2414_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
-        Dim inci As Integer = gdtbMain.Columns.Count
-        Dim intITAK As Integer = 0
+    Private Sub RptMT2414_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
         Dim intBUNRI As Integer = 0
         Dim strBUNRI_NAME As String = ""
 
